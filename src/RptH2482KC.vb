@@ -1,0 +1,4 @@
+Public Class RptH2482KC
+    Inherits GrapeCity.ActiveReports.SectionReport
+
+End Class
