@@ -18,7 +18,7 @@ fi
 # PostgreSQL: the role and database that src/INI/共通初期設定.xml names, the schema and the
 # Oracle built-ins of the stand-in.
 read -r pgver pgcluster _ < <(pg_lsclusters -h | head -n 1)
-$SUDO pg_ctlcluster "$pgver" "$pgcluster" start 2>/dev/null || true
+$SUDO pg_ctlcluster "$pgver" "$pgcluster" start >/dev/null 2>&1 || true
 until $SUDO runuser -u postgres -- pg_isready -q; do sleep 1; done
 psql_admin() { $SUDO runuser -u postgres -- psql -v ON_ERROR_STOP=1 -tAq "$@"; }
 [ "$(psql_admin -c "SELECT 1 FROM pg_roles WHERE rolname = 'h2482kc'")" = 1 ] ||

@@ -47,4 +47,22 @@ Public Module TestDb
         Next
     End Sub
 
+    ''' <summary>Stores 1 and 2; category 1 (department 100) and 2 (department 200); items 4901 and 4902 in both stores.</summary>
+    Public Sub InsertItems()
+        ClearAll()
+        InsertMasters(1, 2, 2)
+        For tenpo As Integer = 1 To 2
+            Insert("SYOHN", "KAISYA,TENPO,CD,BUMON,UKIN,DKIN", 1, tenpo, 4901, 100, 150, 100.5D)
+            Insert("SYOHN", "KAISYA,TENPO,CD,BUMON,UKIN,DKIN", 1, tenpo, 4902, 200, 300, 200)
+        Next
+    End Sub
+
+    ''' <summary>InsertItems, and store 1's stock on 2026/12/01: 3 of 4901, 2 of 4902 (moving cost 180).</summary>
+    Public Sub InsertSnapshot()
+        InsertItems()
+        Insert("ZAITZ", "KAISYA,TENPO,S_DATE,JAN,BUMON,TAKOSU", 1, 1, 20261201, 4901, 100, 3)
+        Insert("ZAITZ", "KAISYA,TENPO,S_DATE,JAN,BUMON,TAKOSU", 1, 1, 20261201, 4902, 200, 2)
+        Insert("MOVTANKA", "KAISYA,S_DATE,JAN,IDKIN", 1, 20261201, 4902, 180)
+    End Sub
+
 End Module
