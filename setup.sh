@@ -7,7 +7,7 @@ cd "$(dirname "$0")"
 SUDO=""
 [ "$(id -u)" = 0 ] || SUDO=sudo
 
-packages="mono-complete xvfb xdotool libgdiplus fonts-ipafont-gothic postgresql cups printer-driver-cups-pdf"
+packages="mono-complete xvfb xdotool libgdiplus fonts-ipafont-gothic postgresql cups printer-driver-cups-pdf poppler-utils"
 missing=""
 for p in $packages; do dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"; done
 if [ -n "$missing" ]; then
