@@ -26,7 +26,7 @@ psql_admin() { $SUDO runuser -u postgres -- psql -v ON_ERROR_STOP=1 -tAq "$@"; }
 [ "$(psql_admin -c "SELECT 1 FROM pg_database WHERE datname = 'h2482kc'")" = 1 ] ||
     psql_admin -c "CREATE DATABASE h2482kc OWNER h2482kc"
 for f in db/H2482KC.sql stubs/Oracle.DataAccess/oracle_compat.sql; do
-    PGPASSWORD=h2482kc psql -h localhost -U h2482kc -d h2482kc -v ON_ERROR_STOP=1 -q -f "$f"
+    PGPASSWORD=h2482kc PGOPTIONS=--client-min-messages=warning psql -h localhost -U h2482kc -d h2482kc -v ON_ERROR_STOP=1 -q -f "$f"
 done
 
 # CUPS: the queue PDF writes each print job as a PDF file.

@@ -53,6 +53,7 @@ Partial Class FrmRptPrint
         Me.ControlBox = False
         Me.Controls.Add(Me.Viewer1)
         Me.Name = "FrmRptPrint"
+        Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.ResumeLayout(False)
 

@@ -5,9 +5,6 @@ Public Class ReportTests
 
     Private Const C_TITLE As String = "店別大分類別  在庫原価売価集計表"
     Private ReadOnly queueDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
-    ' FrmRptPrint's Load sets ShowInTaskbar; Mono re-creates the window for it, so Load runs twice
-    ' (two outputs) and ShowDialog then fails on the disposed form. Skipped until that is settled.
-    Private Const C_MONO As String = "FrmRptPrint sets ShowInTaskbar in Load, which breaks ShowDialog under Mono"
     Private ReadOnly pdfFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PDF", C_TITLE.Replace(" ", "") & "_H2482KC.PDF")
     Private ReadOnly opened As New List(Of String)
     Private pages As List(Of String())
@@ -125,7 +122,7 @@ Public Class ReportTests
         Assert.Equal(pages.Count, QueuedPages(since))
     End Sub
 
-    <Fact(Skip:=C_MONO)>
+    <Fact>
     Public Sub Print_F6_PrintsOnTheSettingsPrinter_AnUnknownPrinterOpensThePrintDialog()
         InsertStock(3)
         Dim since = Now
@@ -135,7 +132,7 @@ Public Class ReportTests
         Assert.Equal("即印字、終了しました。", Press(6, Sub(m) gstrPrinterNm = "未登録", Click("Cancel")))
     End Sub
 
-    <Fact(Skip:=C_MONO)>
+    <Fact>
     Public Sub Pdf_F7_WritesTheReportInThePdfFolder()
         InsertStock(3)
         File.Delete(pdfFile)

@@ -12,7 +12,7 @@ MONO_IOMAP=all timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$out/x
 rc=$?
 set -e
 [ -f "$out/results.xml" ] || { echo "0 passed, 1 failed (the test run did not finish)"; exit 1; }
-total=$(grep -o 'total="[0-9]*"' "$out/results.xml" | head -1 | tr -dc 0-9)
-failed=$(grep -o 'failed="[0-9]*"' "$out/results.xml" | head -1 | tr -dc 0-9)
-echo "$((total - failed)) passed, $failed failed"
+passed=$(grep -o ' passed="[0-9]*"' "$out/results.xml" | head -1 | tr -dc 0-9)
+failed=$(grep -o ' failed="[0-9]*"' "$out/results.xml" | head -1 | tr -dc 0-9)
+echo "$passed passed, $failed failed"
 exit $rc
