@@ -46,8 +46,8 @@ Public Class EntryScreenTests
                      Press(frm, Keys.Enter, Keys.Enter, Keys.Enter, Keys.Enter)
                      Type(frm, "200")
                      Press(frm, Keys.Enter)
-                     Assert.Equal({"7", "", "99999", "200", "部門2"},
-                                  {frm.TxtTenpoFrom.Text, frm.LblTenpoNmFrom.Text, frm.TxtTenpoTo.Text, frm.TxtBumonFrom.Text, frm.LblBumonNmFrom.Text})
+                     Assert.Equal({"7", "", "99999", "", "200", "部門2"},
+                                  {frm.TxtTenpoFrom.Text, frm.LblTenpoNmFrom.Text, frm.TxtTenpoTo.Text, frm.LblTenpoNmTo.Text, frm.TxtBumonFrom.Text, frm.LblBumonNmFrom.Text})
                  End Sub)
     End Sub
 
