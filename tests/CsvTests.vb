@@ -4,17 +4,13 @@ Imports System.IO
 Public Class CsvTests
 
     Private Shared ReadOnly bin As String = AppDomain.CurrentDomain.BaseDirectory
-    Private Const title As String = "ＣＳＶ書出し"
 
-    Private Shared Sub WithForm(body As Action(Of frmH2482KC))
-        RunUi(Sub()
-                  Dim frm As New frmH2482KC
-                  frm.Show()
-                  Application.DoEvents()
-                  frm.TxtDate.Text = "2026/12/01"
-                  body(frm)
-                  If Not frm.IsDisposed Then frm.Close()
-              End Sub)
+    ''' <summary>The main window on TestDb's snapshot of 2026/12/01.</summary>
+    Private Shared Sub OnSnapshot(body As Action(Of frmH2482KC))
+        OnMainWindow(Sub(frm)
+                         frm.TxtDate.Text = "2026/12/01"
+                         body(frm)
+                     End Sub)
     End Sub
 
     <Fact>
@@ -23,11 +19,11 @@ Public Class CsvTests
         Dim file = Path.Combine(bin, "CSV", "zaiko.csv")
         IO.File.Delete(file)
         Dim offered As String = Nothing
-        WithForm(Sub(frm)
-                     SaveAs(title, "zaiko.csv", Sub(name) offered = name)
-                     frm.CntFP.cntFkey_Down_Chk(8)
-                     Assert.Equal("ＣＳＶ書出し終了しました。", frm.CntFP.mcntFPstrMsg)
-                 End Sub)
+        OnSnapshot(Sub(frm)
+                       SaveAs("zaiko.csv", Sub(name) offered = name)
+                       Press(frm, Keys.F8)
+                       Assert.Equal("ＣＳＶ書出し終了しました。", frm.CntFP.mcntFPstrMsg)
+                   End Sub)
         Assert.Equal("店別大分類別在庫原価売価集計表_H2482KC.csv", offered)
         Assert.Equal({"店別大分類別在庫原価売価集計表",
                       "店舗コード,店舗名称,大分類1(原価),大分類1(売価),大分類2(原価),大分類2(売価),,,,,,,,,,,合計(原価),合計(売価)",
@@ -47,19 +43,17 @@ Public Class CsvTests
         Dim log = Path.Combine(bin, "LOG", Now.ToString("yyyyMMdd") & ".log")
         Dim logLines = If(IO.File.Exists(log), IO.File.ReadAllLines(log).Length, 0)
         Try
-            WithForm(Sub(frm)
-                         SaveAs(title, Path.Combine(folder, "first.csv"))
-                         frm.CntFP.cntFkey_Down_Chk(8)
-                         frm.CntFP.cntFkey_Down_Chk(1)
-                         Assert.True(frm.IsDisposed)
-                     End Sub)
+            OnSnapshot(Sub(frm)
+                           SaveAs(Path.Combine(folder, "first.csv"))
+                           Press(frm, Keys.F8, Keys.F1)
+                           Assert.True(frm.IsDisposed)
+                       End Sub)
             Assert.Contains("<XmlCSV_WRITE_PATHLast>" & folder & "</XmlCSV_WRITE_PATHLast>", IO.File.ReadAllText(settings))
-            Dim lines = String.Join(vbLf, IO.File.ReadAllLines(log).Skip(logLines))
-            Assert.Matches("(?s)プログラム開始.*プログラム終了", lines)
-            WithForm(Sub(frm)
-                         SaveAs(title, "second.csv")
-                         frm.CntFP.cntFkey_Down_Chk(8)
-                     End Sub)
+            Assert.Matches("(?s)プログラム開始.*プログラム終了", String.Join(vbLf, IO.File.ReadAllLines(log).Skip(logLines)))
+            OnSnapshot(Sub(frm)
+                           SaveAs("second.csv")
+                           Press(frm, Keys.F8)
+                       End Sub)
             Assert.True(IO.File.Exists(Path.Combine(folder, "second.csv")))
         Finally
             IO.File.WriteAllBytes(settings, original)
@@ -71,14 +65,14 @@ Public Class CsvTests
         TestDb.InsertSnapshot()
         Dim file = Path.Combine(bin, "CSV", "zaiko.txt")
         IO.File.Delete(file)
-        WithForm(Sub(frm)
-                     SaveAs(title, Nothing)
-                     frm.CntFP.cntFkey_Down_Chk(8)
-                     Assert.Equal("ユーザーキャンセルされました。", frm.CntFP.mcntFPstrMsg)
-                     SaveAs(title, "zaiko.txt")
-                     frm.CntFP.cntFkey_Down_Chk(8)
-                     Assert.Equal("拡張子が（．ＣＳＶ）ではありません。", frm.CntFP.mcntFPstrMsg)
-                 End Sub)
+        OnSnapshot(Sub(frm)
+                       Answer(Sub(dlg) ClickButton(dlg, "Cancel"))
+                       Press(frm, Keys.F8)
+                       Assert.Equal("ユーザーキャンセルされました。", frm.CntFP.mcntFPstrMsg)
+                       SaveAs("zaiko.txt")
+                       Press(frm, Keys.F8)
+                       Assert.Equal("拡張子が（．ＣＳＶ）ではありません。", frm.CntFP.mcntFPstrMsg)
+                   End Sub)
         Assert.False(IO.File.Exists(file))
     End Sub
 

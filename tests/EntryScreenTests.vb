@@ -7,16 +7,7 @@ Public Class EntryScreenTests
         TestDb.ClearAll()
         TestDb.InsertMasters(1, 3, 2)
         TestDb.Insert("TENPO", "KAISYA,CD,NM", 2, 1, "他社店")
-        RunUi(Sub()
-                  Using frm As New frmH2482KC
-                      WatchDialogs()
-                      frm.Show()
-                      Application.DoEvents()
-                      body(frm)
-                      CheckAnswers()
-                      If Not frm.IsDisposed Then frm.Close()
-                  End Using
-              End Sub)
+        OnMainWindow(body)
     End Sub
 
     Private Shared Function Center(ctl As Control) As Point

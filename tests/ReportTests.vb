@@ -6,8 +6,6 @@ Public Class ReportTests
     Private Const C_TITLE As String = "店別大分類別  在庫原価売価集計表"
     Private ReadOnly queueDir As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
     Private ReadOnly pdfFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PDF", C_TITLE.Replace(" ", "") & "_H2482KC.PDF")
-    Private ReadOnly opened As New List(Of String)
-    Private pages As List(Of String())
 
     ''' <summary>Stores 1 to n, each holding s pieces of one category-1 item (retail 100, cost 60) today.</summary>
     Private Shared Sub InsertStock(stores As Integer)
@@ -19,68 +17,15 @@ Public Class ReportTests
         Next
     End Sub
 
-    ''' <summary>
-    ''' Opens the main window, runs setup and presses the F-key. Each window that opens is offered to
-    ''' the next answer, which gives what to do with it (or Nothing when it is not its window); the
-    ''' preview's pages are kept. Windows still open after 30 s are closed, so no test hangs. All the
-    ''' answers must be used. Returns the panel's message.
-    ''' </summary>
-    Private Function Press(key As Integer, setup As Action(Of frmH2482KC), ParamArray answers() As Func(Of Form, Action)) As String
+    ''' <summary>Presses the F-key on the main window (after setup) and returns the panel's message.</summary>
+    Private Shared Function PressKey(key As Keys, Optional setup As Action(Of frmH2482KC) = Nothing) As String
         Dim msg As String = Nothing
-        Dim pending As New Queue(Of Func(Of Form, Action))(answers)
-        RunUi(Sub()
-                  Using frm As New frmH2482KC, t As New Timer With {.Interval = 300}
-                      frm.Show()
-                      Application.DoEvents()
-                      setup?.Invoke(frm)
-                      Dim watch = Stopwatch.StartNew()
-                      ' The answer runs after the tick, so that ticks go on in the windows it opens.
-                      AddHandler t.Tick, Sub()
-                                             For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x IsNot frm AndAlso x.Visible).ToList
-                                                 If Not opened.Contains(f.Name) Then opened.Add(f.Name)
-                                                 If TypeOf f Is FrmRptPrint Then pages = PageTexts(f)
-                                                 If watch.Elapsed.TotalSeconds > 30 Then f.Close() : Continue For
-                                                 Dim act = If(pending.Count = 0, Nothing, pending.Peek()(f))
-                                                 If act IsNot Nothing Then pending.Dequeue() : frm.BeginInvoke(act)
-                                             Next
-                                         End Sub
-                      t.Start()
-                      frm.CntFP.cntFkey_Down_Chk(key)
-                      t.Stop()
-                      msg = frm.CntFP.mcntFPstrMsg
-                      frm.Close()
-                  End Using
-              End Sub)
-        Assert.Empty(pending)
+        OnMainWindow(Sub(frm)
+                         setup?.Invoke(frm)
+                         Press(frm, key)
+                         msg = frm.CntFP.mcntFPstrMsg
+                     End Sub)
         Return msg
-    End Function
-
-    ''' <summary>Clicks the window's button or tool button with that text, when it has one.</summary>
-    Private Shared Function Click(text As String) As Func(Of Form, Action)
-        Return Function(f) Find(f, text)
-    End Function
-
-    Private Shared Function Find(f As Control, text As String) As Action
-        For Each c In Descendants(f)
-            If TypeOf c Is Button AndAlso c.Text = text Then Return AddressOf DirectCast(c, Button).PerformClick
-            Dim item = TryCast(c, ToolStrip)?.Items.Cast(Of ToolStripItem).FirstOrDefault(Function(i) i.Text = text)
-            If item IsNot Nothing Then Return AddressOf item.PerformClick
-        Next
-        Return Nothing
-    End Function
-
-    Private Shared Iterator Function Descendants(c As Control) As IEnumerable(Of Control)
-        For Each child As Control In c.Controls
-            Yield child
-            For Each d In Descendants(child)
-                Yield d
-            Next
-        Next
-    End Function
-
-    ''' <summary>The texts on the preview's pages, page by page.</summary>
-    Private Shared Function PageTexts(f As Form) As List(Of String())
-        Return DirectCast(f, FrmRptPrint).Viewer1.Document.Pages.Select(Function(p) p.Items.Select(Function(i) i.Text).ToArray).ToList
     End Function
 
     ''' <summary>The PDF that the print queue writes after the given time, once complete; its page count.</summary>
@@ -88,9 +33,8 @@ Public Class ReportTests
         For i As Integer = 1 To 60
             Threading.Thread.Sleep(500)
             Dim file = If(Directory.Exists(queueDir), New DirectoryInfo(queueDir).GetFiles("*.pdf").FirstOrDefault(Function(x) x.LastWriteTime > since), Nothing)
-            If file IsNot Nothing AndAlso Tool("pdfinfo", file.FullName).Contains("Pages:") Then
-                Return CInt(Tool("pdfinfo", file.FullName).Split({vbLf}, StringSplitOptions.None).First(Function(l) l.StartsWith("Pages:")).Substring(6))
-            End If
+            Dim info = If(file Is Nothing, "", Tool("pdfinfo", file.FullName))
+            If info.Contains("Pages:") Then Return CInt(info.Split({vbLf}, StringSplitOptions.None).First(Function(l) l.StartsWith("Pages:")).Substring(6))
         Next
         Return 0
     End Function
@@ -112,7 +56,12 @@ Public Class ReportTests
     Public Sub Preview_F5_ShowsEveryStoreOverPagesWithGrandTotals_AndF9PrintsThem()
         InsertStock(40)
         Dim since = Now
-        Press(5, Nothing, Click("F9 印刷"), Click("OK"))
+        Dim pages As List(Of String()) = Nothing
+        PressKey(Keys.F5, Sub(frm) Answer(Sub(preview)
+                                               pages = DirectCast(preview, FrmRptPrint).Viewer1.Document.Pages.Select(Function(p) p.Items.Select(Function(i) i.Text).ToArray).ToList
+                                               Answer(Sub(dlg) ClickButton(dlg, "OK"))
+                                               ClickButton(preview, "F9 印刷")
+                                           End Sub))
         Assert.True(pages.Count > 1)
         Assert.All(Enumerable.Range(1, 40), Sub(s) Assert.Single(pages.SelectMany(Function(p) p).Where(Function(t) t = "店舗" & s)))
         Assert.All(pages, Sub(p) Assert.Contains("大分類1", p))
@@ -126,17 +75,20 @@ Public Class ReportTests
     Public Sub Print_F6_PrintsOnTheSettingsPrinter_AnUnknownPrinterOpensThePrintDialog()
         InsertStock(3)
         Dim since = Now
-        Assert.Equal("即印字、終了しました。", Press(6, Nothing))
+        Assert.Equal("即印字、終了しました。", PressKey(Keys.F6))
         Assert.Equal(1, QueuedPages(since))
         Assert.Matches("即印字,文書管理連番 :\d+,担当者 :1$", LastLogLine())
-        Assert.Equal("即印字、終了しました。", Press(6, Sub(m) gstrPrinterNm = "未登録", Click("Cancel")))
+        Assert.Equal("即印字、終了しました。", PressKey(Keys.F6, Sub(frm)
+                                                                 gstrPrinterNm = "未登録"
+                                                                 Answer(Sub(dlg) ClickButton(dlg, "Cancel"), Function(f) TypeOf f IsNot FrmRptPrint)
+                                                             End Sub))
     End Sub
 
     <Fact>
     Public Sub Pdf_F7_WritesTheReportInThePdfFolder()
         InsertStock(3)
         File.Delete(pdfFile)
-        Assert.Equal("ＰＤＦ作成終了しました。", Press(7, Nothing, Click("Save")))
+        Assert.Equal("ＰＤＦ作成終了しました。", PressKey(Keys.F7, Sub(frm) SaveAs(Nothing)))
         Dim text As String = Tool("pdftotext", "-layout", pdfFile, "-")
         Assert.All({"店舗1", "店舗2", "店舗3", "大分類1", "総合計"}, Sub(t) Assert.Contains(t, text))
         Assert.Matches("ＰＤＦ,文書管理連番 :\d+,担当者 :1$", LastLogLine())
@@ -146,24 +98,20 @@ Public Class ReportTests
     Public Sub Pdf_F7_CancelAndAWrongExtensionWriteNothing()
         InsertStock(3)
         File.Delete(pdfFile)
-        Assert.Equal("ユーザーキャンセルされました。", Press(7, Nothing, Click("Cancel")))
-        Assert.Equal("拡張子が（．ＰＤＦ）ではありません。",
-                     Press(7, Nothing, Function(f)
-                                           Dim save = Find(f, "Save")
-                                           If save Is Nothing Then Return Nothing
-                                           Return Sub()
-                                                      Descendants(f).OfType(Of ComboBox).First(Function(c) c.Text.EndsWith(".PDF")).Text = "x.txt"
-                                                      save()
-                                                  End Sub
-                                       End Function))
+        Assert.Equal("ユーザーキャンセルされました。", PressKey(Keys.F7, Sub(frm) Answer(Sub(dlg) ClickButton(dlg, "Cancel"))))
+        Assert.Equal("拡張子が（．ＰＤＦ）ではありません。", PressKey(Keys.F7, Sub(frm) SaveAs("x.txt")))
         Assert.False(File.Exists(pdfFile))
     End Sub
 
     <Fact>
     Public Sub NoData_SaysNothingWasFoundAndOpensNoWindow()
         InsertStock(3)
-        Assert.Equal("対象データは、見つかりませんでした。", Press(5, Sub(m) m.TxtTenpoFrom.Text = "4"))
-        Assert.Empty(opened)
+        Dim opened As Form = Nothing
+        Assert.Equal("対象データは、見つかりませんでした。", PressKey(Keys.F5, Sub(frm)
+                                                                              frm.TxtTenpoFrom.Text = "4"
+                                                                              Answer(Sub(f) opened = f)
+                                                                          End Sub))
+        Assert.Null(opened)
     End Sub
 
 End Class

@@ -60,16 +60,59 @@ Public Module UserInput
         End While
     End Sub
 
+    ''' <summary>Opens the main window as the program does, runs body on it and closes it; a dialog left unanswered fails.</summary>
+    Public Sub OnMainWindow(body As Action(Of frmH2482KC))
+        RunUi(Sub()
+                  Using frm As New frmH2482KC
+                      WatchDialogs()
+                      frm.Show()
+                      Application.DoEvents()
+                      body(frm)
+                      CheckAnswers()
+                      If Not frm.IsDisposed Then frm.Close()
+                  End Using
+              End Sub)
+    End Sub
+
+    Private Iterator Function Descendants(c As Control) As IEnumerable(Of Control)
+        For Each child As Control In c.Controls
+            Yield child
+            For Each d In Descendants(child)
+                Yield d
+            Next
+        Next
+    End Function
+
+    ''' <summary>Clicks the window's button or tool button with that text.</summary>
+    Public Sub ClickButton(f As Form, text As String)
+        For Each c In Descendants(f)
+            If TypeOf c Is Button AndAlso c.Text = text Then DirectCast(c, Button).PerformClick() : Return
+            Dim item = TryCast(c, ToolStrip)?.Items.Cast(Of ToolStripItem).FirstOrDefault(Function(i) i.Text = text)
+            If item IsNot Nothing Then item.PerformClick() : Return
+        Next
+        Throw New Exception("No button " & text & " in " & f.Text)
+    End Sub
+
+    ''' <summary>Answers the save dialog: types the name (or keeps the one offered, which seen gets) and presses Save.</summary>
+    Public Sub SaveAs(name As String, Optional seen As Action(Of String) = Nothing)
+        Answer(Sub(dlg)
+                   Dim box = dlg.Controls.OfType(Of ComboBox)().First(Function(c) c.Focused)
+                   If seen IsNot Nothing Then seen(box.Text)
+                   If name IsNot Nothing Then box.Text = name
+                   ClickButton(dlg, "Save")
+               End Sub)
+    End Sub
+
     ''' <summary>
-    ''' Answers the next dialog that opens (one at a time). It is closed afterwards if the answer
-    ''' left it open, so that none is left hanging.
+    ''' Answers the next dialog that opens (one at a time; only one that isIt takes, when given). It
+    ''' is closed afterwards if the answer left it open, so that none is left hanging.
     ''' </summary>
-    Public Sub Answer(act As Action(Of Form))
+    Public Sub Answer(act As Action(Of Form), Optional isIt As Func(Of Form, Boolean) = Nothing)
         Dim before = Application.OpenForms.Cast(Of Form).ToList()
         pending?.Dispose()
         pending = New Timer With {.Interval = 100}
         AddHandler pending.Tick, Sub()
-                                     Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not before.Contains(f))
+                                     Dim dlg = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso Not before.Contains(f) AndAlso (isIt Is Nothing OrElse isIt(f)))
                                      If dlg Is Nothing Then Return
                                      pending.Dispose()
                                      Try
