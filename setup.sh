@@ -30,7 +30,7 @@ for f in db/H2482KC.sql stubs/Oracle.DataAccess/oracle_compat.sql; do
 done
 
 # CUPS: the queue PDF writes each print job as a PDF file.
-pgrep -x cupsd >/dev/null || $SUDO cupsd
+lpstat -r 2>/dev/null | grep -q "is running" || $SUDO cupsd
 until lpstat -r 2>/dev/null | grep -q "is running"; do sleep 1; done
 lpstat -p PDF >/dev/null 2>&1 ||
     $SUDO lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd
