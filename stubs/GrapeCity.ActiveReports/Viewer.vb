@@ -9,8 +9,6 @@ Namespace Viewer.Win
     Public Class Viewer
         Inherits UserControl
 
-        Private mDocument As SectionDocument
-
         Public ReadOnly Property ReportViewer As New ReportViewer
         Public ReadOnly Property Toolbar As New ViewerToolbar
         Public ReadOnly Property Sidebar As New SidebarPanel
@@ -28,11 +26,10 @@ Namespace Viewer.Win
         ''' <summary>The pages shown: those the document holds now and after each Run.</summary>
         Public Property Document As SectionDocument
             Get
-                Return mDocument
+                Return ReportViewer.Document
             End Get
             Set(value As SectionDocument)
-                If mDocument IsNot Nothing Then RemoveHandler mDocument.PagesChanged, AddressOf ReportViewer.ShowPages
-                mDocument = value
+                If ReportViewer.Document IsNot Nothing Then RemoveHandler ReportViewer.Document.PagesChanged, AddressOf ReportViewer.ShowPages
                 ReportViewer.Document = value
                 If value IsNot Nothing Then AddHandler value.PagesChanged, AddressOf ReportViewer.ShowPages
                 ReportViewer.ShowPages(Me, EventArgs.Empty)
