@@ -830,7 +830,7 @@ Public Class clsH2482KC_DB
     ''' </summary>
     Private Function fncSQL_Read(ByVal strSQL As String, ByRef dt As DataTable) As Boolean
 
-        Dim dr As OracleDataReader
+        Dim dr As OracleDataReader = Nothing
         Dim strFunctionName As String
 
         '関数名取得
@@ -874,6 +874,7 @@ Public Class clsH2482KC_DB
             ' must add its bind values right before its own fncSQL_Read call and after any read
             ' nested inside it.
             mcmdMate.Parameters.Clear()
+            If dr IsNot Nothing Then dr.Close()
 
         End Try
 

@@ -42,7 +42,7 @@ Public Class frmH2482KC
 
         gobjCommDB.psb共通終了()
 
-        If gobjCommDB.mcnnMate.State = ConnectionState.Closed Then
+        If gobjCommDB.mcnnMate.State <> ConnectionState.Closed Then
             gobjCommDB.mcnnMate.Close()
         End If
     End Sub
@@ -142,14 +142,16 @@ Public Class frmH2482KC
         Dim comboBox As ComboBox = SelectTextBoxToComboBox(targetTextbox)
         Dim label As Label = SelectTextBoxToLabel(targetTextbox)
         Dim dataSource As DataTable = New DataTable
-        ' This needs the combo box to already hold a DataTable. ComboBoxDataSourceSetting sets it
-        ' on Shown, and only when the master query returned a table.
-        dataSource = DirectCast(comboBox.DataSource, Data.DataTable).Copy
+        ' ComboBoxDataSourceSetting sets the combo box's DataTable on Shown, and only when the
+        ' master query returned a table; without one no code has a name.
+        If comboBox.DataSource IsNot Nothing Then dataSource = DirectCast(comboBox.DataSource, Data.DataTable).Copy
 
         If targetTextbox.Text = String.Empty Then
             ' An emptied field gets back the configured default, which subInit_ControlValue fills
             ' with the full range when the setting is blank.
             targetTextbox.Text = gudt項目Data(targetTextbox.Tag).strNewSet
+            label.Text = String.Empty
+        ElseIf comboBox.DataSource Is Nothing Then
             label.Text = String.Empty
         Else
             ' The code goes into the filter unquoted, so CD is matched as a number. With no match
@@ -365,7 +367,7 @@ Public Class frmH2482KC
             ' The slashes are stripped and put back so input typed with or without slashes is
             ' tested the same way. Only dates from 1900/01/01 to 9998/12/31 preselect the
             ' calendar; anything else opens it on gintSTART_Date.
-            If IsDate(Format(CInt(Replace(objText.Text, "/", "")), "0000/00/00")) = True Then
+            If IsDate(Format(Val(Replace(objText.Text, "/", "")), "0000/00/00")) = True Then
                 If Format(CInt(Replace(objText.Text, "/", "")), "0000/00/00") >= CDate("1900/01/01") _
                     AndAlso Format(CInt(Replace(objText.Text, "/", "")), "0000/00/00") <= CDate("9998/12/31") Then
                     wFrmMCalendar.mclMCalender1.SelectionEnd = Format(Format(CInt(Replace(objText.Text, "/", "")), "0000/00/00"), "")
@@ -382,6 +384,7 @@ Public Class frmH2482KC
                 ' caller whether to move focus on.
                 objText.Text = Format(wFrmMCalendar.mdtmOutDate, "yyyy/MM/dd")
             End If
+            wFrmMCalendar.Dispose()
 
             Return wFrmMCalendar.mblnOutFlag
 
@@ -542,6 +545,10 @@ Public Class frmH2482KC
     End Sub
 
     Private Function fncIsExcute(ByRef dt As DataTable) As Boolean
+
+        ' An F key leaves the focused field unvalidated; validating the fields here puts back the
+        ' default of an emptied one, as leaving it does.
+        Me.ValidateChildren()
 
         ' Ranges compare as numbers, and equal ends are allowed. Each failure puts focus on the To
         ' field of that range.
@@ -834,6 +841,7 @@ Public Class frmH2482KC
             sr.Close()
             '運用設定情報取得エラー
             MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End
         End Try
     End Sub
 

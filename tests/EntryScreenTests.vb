@@ -40,6 +40,13 @@ Public Class EntryScreenTests
                      Assert.Equal({"7", "", "99999", "", "200", "部門2"},
                                   {frm.TxtTenpoFrom.Text, frm.LblTenpoNmFrom.Text, frm.TxtTenpoTo.Text, frm.LblTenpoNmTo.Text, frm.TxtBumonFrom.Text, frm.LblBumonNmFrom.Text})
                  End Sub)
+        ' A master without rows leaves its lists unbound, and its codes without a name.
+        TestDb.ClearAll()
+        OnMainWindow(Sub(frm)
+                         Type(frm, "2")
+                         Press(frm, Keys.Enter)
+                         Assert.Equal({"2", ""}, {frm.TxtTenpoFrom.Text, frm.LblTenpoNmFrom.Text})
+                     End Sub)
     End Sub
 
     <Fact>
@@ -98,6 +105,15 @@ Public Class EntryScreenTests
                      Click(Center(frm.TxtDate), 2)
                      Assert.Equal("2024/01/06", frm.TxtDate.Text)
                      Assert.Same(frm.TxtDate, frm.ActiveControl)
+                     ' Text that is no date, such as a lone slash, opens it on today.
+                     frm.TxtDate.Text = "/"
+                     Dim selected As Date
+                     Answer(Sub(dlg)
+                                selected = DirectCast(dlg, FrmMCalendar.mFrmMCalendar).mclMCalender1.SelectionStart
+                                Press(dlg, Keys.Escape)
+                            End Sub)
+                     Press(frm, Keys.Home)
+                     Assert.Equal(Today, selected)
                  End Sub)
     End Sub
 
@@ -153,6 +169,16 @@ Public Class EntryScreenTests
                          Assert.Equal("範囲指定が違います。", msg)
                          Assert.Same(pair(1), frm.ActiveControl)
                      Next
+                     ' F5 in a field just emptied puts its default back first, as leaving it would.
+                     Press(frm, Keys.F3)
+                     frm.TxtDaibunruiFrom.Text = "10"
+                     frm.TxtDaibunruiTo.Text = "9"
+                     frm.ActiveControl = frm.TxtTenpoTo
+                     frm.TxtTenpoTo.Text = ""
+                     Answer(Sub(dlg) Press(dlg, Keys.Enter))
+                     Press(frm, Keys.F5)
+                     Assert.Equal("99999", frm.TxtTenpoTo.Text)
+                     Assert.Same(frm.TxtDaibunruiTo, frm.ActiveControl)
                  End Sub)
     End Sub
 

@@ -19,4 +19,23 @@ Public Class StartTests
                      End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Start_AScreenDefinitionWithTooFewPartsShowsTheErrorAndEnds()
+        ' End stops the process, so the program runs on its own from a copy of its folder.
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "H2482KC_StartTests")
+        If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+        My.Computer.FileSystem.CopyDirectory(Application.StartupPath, dir)
+        Dim xml = IO.Path.Combine(dir, "INI", "H2482KC_在庫原価売価集計表.xml")
+        IO.File.WriteAllText(xml, Text.RegularExpressions.Regex.Replace(IO.File.ReadAllText(xml), "<Xml部門終了>.*</Xml部門終了>", "<Xml部門終了>部門:,1,0</Xml部門終了>"), New Text.UTF8Encoding(True))
+        Using app = Process.Start(New ProcessStartInfo("mono", "H2482KC.exe") With {.WorkingDirectory = dir, .UseShellExecute = False, .RedirectStandardError = True})
+            ' The message box is answered with a click on its OK button.
+            Using answer = Process.Start("xdotool", "search --sync --onlyvisible --name ^OK$ mousemove --window %1 5 5 click 1")
+                If Not answer.WaitForExit(30000) Then answer.Kill()
+            End Using
+            Dim ended = app.WaitForExit(15000)
+            If Not ended Then app.Kill()
+            Assert.True(ended, "The program went on after its screen definition failed to load.")
+        End Using
+    End Sub
+
 End Class
