@@ -15,11 +15,19 @@ if [ -n "$missing" ]; then
     $SUDO env DEBIAN_FRONTEND=noninteractive apt-get install -y $missing
 fi
 
+wait_for() { for _ in $(seq 60); do "$@" && return; sleep 1; done; echo "setup.sh: gave up waiting for: $*" >&2; exit 1; }
+
 # PostgreSQL: the role and database that src/INI/共通初期設定.xml names, the schema and the
 # Oracle built-ins of the stand-in.
-read -r pgver pgcluster _ < <(pg_lsclusters -h | head -n 1)
-$SUDO pg_ctlcluster "$pgver" "$pgcluster" start >/dev/null 2>&1 || true
-until $SUDO runuser -u postgres -- pg_isready -q; do sleep 1; done
+read -r pgver pgcluster pgport _ _ pgdata _ < <(pg_lsclusters -h | head -n 1)
+if ! $SUDO runuser -u postgres -- pg_isready -q; then
+    # A killed server leaves its lock files; once another process has that pid, the server won't start.
+    for f in "$pgdata/postmaster.pid" "/var/run/postgresql/.s.PGSQL.$pgport.lock"; do
+        pid=$($SUDO head -n 1 "$f" 2>/dev/null) && ! grep -qx postgres "/proc/$pid/comm" 2>/dev/null && $SUDO rm -f "$f"
+    done
+    $SUDO pg_ctlcluster "$pgver" "$pgcluster" start >/dev/null 2>&1 || true
+fi
+wait_for $SUDO runuser -u postgres -- pg_isready -q
 psql_admin() { $SUDO runuser -u postgres -- psql -v ON_ERROR_STOP=1 -tAq "$@"; }
 [ "$(psql_admin -c "SELECT 1 FROM pg_roles WHERE rolname = 'h2482kc'")" = 1 ] ||
     psql_admin -c "CREATE ROLE h2482kc LOGIN PASSWORD 'h2482kc'"
@@ -31,6 +39,6 @@ done
 
 # CUPS: the queue PDF writes each print job as a PDF file.
 lpstat -r 2>/dev/null | grep -q "is running" || $SUDO cupsd
-until lpstat -r 2>/dev/null | grep -q "is running"; do sleep 1; done
+wait_for sh -c 'lpstat -r 2>/dev/null | grep -q "is running"'
 lpstat -p PDF >/dev/null 2>&1 ||
     $SUDO lpadmin -p PDF -v cups-pdf:/ -E -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd

@@ -40,7 +40,7 @@ Public Class ReportTests
     End Function
 
     Private Shared Function Tool(name As String, ParamArray args() As String) As String
-        Using p = Process.Start(New ProcessStartInfo(name, String.Join(" ", args.Select(Function(a) """" & a & """"))) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Using p = Process.Start(New ProcessStartInfo(name, String.Join(" ", args.Select(Function(a) """" & a & """"))) With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8})
             Dim text As String = p.StandardOutput.ReadToEnd()
             p.WaitForExit()
             Return text

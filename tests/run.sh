@@ -8,7 +8,7 @@ rm -rf "$out/INI"
 dotnet build tests/H2482KC.Tests.vbproj -nologo -v q
 rm -f "$out/results.xml"
 set +e
-MONO_IOMAP=all timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$out/xunit.console.exe" "$out/H2482KC.Tests.dll" -noshadow -xml "$out/results.xml" "$@"
+MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x1024x24" timeout -k 10 900 mono "$out/xunit.console.exe" "$out/H2482KC.Tests.dll" -noshadow -xml "$out/results.xml" "$@"
 rc=$?
 set -e
 [ -f "$out/results.xml" ] || { echo "0 passed, 1 failed (the test run did not finish)"; exit 1; }
