@@ -12,10 +12,9 @@ Module ModH2482KC
     Public mcnnMate As New Oracle.DataAccess.Client.OracleConnection           'MATEのコネクション
 
     ''' <summary>
-    ''' VB arrays take an upper bound, so this holds seven slots (0 to 6), one for each KeyCtrl
-    ''' member. Keep it in step with C_MAX_項目.
+    ''' One slot for each KeyCtrl member.
     ''' </summary>
-    Public gudt項目Data(6) As 項目 'KEY項目のみ
+    Public gudt項目Data(C_MAX_項目) As 項目 'KEY項目のみ
     Public Structure 項目
         Dim strName As String
         Dim intLevel As Integer

@@ -2,9 +2,9 @@ Public Class frmH2482KC
 
     Private mblnChk_Cancel As Boolean
     ''' <summary>
-    ''' The upper bound is 6, so there are seven slots, one per key field.
+    ''' One slot per key field, indexed by KeyCtrl.
     ''' </summary>
-    Private mctrlKey(6) As Control
+    Private mctrlKey(C_MAX_項目) As Control
     Private IsComboBoxNextControl As Boolean
     Private mComboBoxMaxWidth As Integer
     Private mComboBoxMinWidth As Integer
@@ -822,7 +822,7 @@ Public Class frmH2482KC
         Dim strXmlFile As String
         Dim serializer As System.Xml.Serialization.XmlSerializer
 
-        strXmlFile = gstrAPL_PATH & "\INI\H2482KC_在庫原価売価集計表.xml"
+        strXmlFile = gstrAPL_PATH & C_FILE_MyXML
         serializer = New System.Xml.Serialization.XmlSerializer(GetType(XmlData))
         ' A file without a byte order mark is read in the system ANSI code page.
         sr = New System.IO.StreamReader( _
@@ -851,34 +851,32 @@ Public Class frmH2482KC
 
         '項目定義設定(Length/Level/Init/Index/TabStop/Focus/strNewSet/strMemo1/strMemo2) 
         strData = Split(mXml画面定義.Xml店舗開始, ",")
-        ' Indexes 0 to 6 must follow the KeyCtrl order, which is also the order of mctrlKey and of
-        ' the Tag values.
-        sub各項目定義変換処理(strData, 0)
+        sub各項目定義変換処理(strData, KeyCtrl.店舗開始)
         strData = Split(mXml画面定義.Xml店舗終了, ",")
-        sub各項目定義変換処理(strData, 1)
+        sub各項目定義変換処理(strData, KeyCtrl.店舗終了)
         strData = Split(mXml画面定義.Xml対象日付, ",")
-        sub各項目定義変換処理(strData, 2)
+        sub各項目定義変換処理(strData, KeyCtrl.対象日付)
         strData = Split(mXml画面定義.Xml大分類開始, ",")
-        sub各項目定義変換処理(strData, 3)
+        sub各項目定義変換処理(strData, KeyCtrl.大分類開始)
         strData = Split(mXml画面定義.Xml大分類終了, ",")
-        sub各項目定義変換処理(strData, 4)
+        sub各項目定義変換処理(strData, KeyCtrl.大分類終了)
         strData = Split(mXml画面定義.Xml部門開始, ",")
-        sub各項目定義変換処理(strData, 5)
+        sub各項目定義変換処理(strData, KeyCtrl.部門開始)
         strData = Split(mXml画面定義.Xml部門終了, ",")
-        sub各項目定義変換処理(strData, 6)
+        sub各項目定義変換処理(strData, KeyCtrl.部門終了)
 
     End Sub
     '画　面　項　目　使　用　区　分　セ　ッ　ト　処　理
     Private Sub sub画面項目セット処理()
         With Me
             '    項目No       項目名              コントロール1   コントロール2
-            subSet画面項目属性(0, .LblTenpo, .TxtTenpoFrom)
-            subSet画面項目属性(1, .LblTenpo, .TxtTenpoTo)
-            subSet画面項目属性(2, .LblDate, .TxtDate)
-            subSet画面項目属性(3, .LblDaibunrui, .TxtDaibunruiFrom)
-            subSet画面項目属性(4, .LblDaibunrui, .TxtDaibunruiTo)
-            subSet画面項目属性(5, .LblBumon, .TxtBumonFrom)
-            subSet画面項目属性(6, .LblBumon, .TxtBumonTo)
+            subSet画面項目属性(KeyCtrl.店舗開始, .LblTenpo, .TxtTenpoFrom)
+            subSet画面項目属性(KeyCtrl.店舗終了, .LblTenpo, .TxtTenpoTo)
+            subSet画面項目属性(KeyCtrl.対象日付, .LblDate, .TxtDate)
+            subSet画面項目属性(KeyCtrl.大分類開始, .LblDaibunrui, .TxtDaibunruiFrom)
+            subSet画面項目属性(KeyCtrl.大分類終了, .LblDaibunrui, .TxtDaibunruiTo)
+            subSet画面項目属性(KeyCtrl.部門開始, .LblBumon, .TxtBumonFrom)
+            subSet画面項目属性(KeyCtrl.部門終了, .LblBumon, .TxtBumonTo)
 
             '外部設定プリンタ名称１をセット
             If mXml画面定義.Xmlプリンター.Trim() = "" Then
@@ -983,13 +981,13 @@ Public Class frmH2482KC
             .TxtBumonFrom.Tag = KeyCtrl.部門開始
             .TxtBumonTo.Tag = KeyCtrl.部門終了
 
-            mctrlKey(0) = .TxtTenpoFrom
-            mctrlKey(1) = .TxtTenpoTo
-            mctrlKey(2) = .TxtDate
-            mctrlKey(3) = .TxtDaibunruiFrom
-            mctrlKey(4) = .TxtDaibunruiTo
-            mctrlKey(5) = .TxtBumonFrom
-            mctrlKey(6) = .TxtBumonTo
+            mctrlKey(KeyCtrl.店舗開始) = .TxtTenpoFrom
+            mctrlKey(KeyCtrl.店舗終了) = .TxtTenpoTo
+            mctrlKey(KeyCtrl.対象日付) = .TxtDate
+            mctrlKey(KeyCtrl.大分類開始) = .TxtDaibunruiFrom
+            mctrlKey(KeyCtrl.大分類終了) = .TxtDaibunruiTo
+            mctrlKey(KeyCtrl.部門開始) = .TxtBumonFrom
+            mctrlKey(KeyCtrl.部門終了) = .TxtBumonTo
         End With
 
         ' From the designer sizes this gives 183 + 20 = 203 open and 20 closed. All six pairs
