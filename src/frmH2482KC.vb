@@ -484,7 +484,7 @@ Public Class frmH2482KC
             NnsTextBox.NnsTextBox.NnsExitCheckSh = True
         Else
             mblnChk_Cancel = True                              'ｷｬﾝｾﾙﾁｪｯｸ有効
-            If (intI = 1) Or (intI = 3) Then                   '終了,中止の時
+            If (intI = C_F_終了) Or (intI = C_F_中止) Then     '終了,中止の時
                 NnsTextBox.NnsTextBox.NnsExitCheckSh = False        'NnsExitCheckを無視する
             End If
         End If
@@ -498,14 +498,14 @@ Public Class frmH2482KC
         DispMessage(String.Empty)
         ' F3 resets the fields to their defaults, but the combo box lists are not reloaded.
         Select Case e
-            Case 1
+            Case C_F_終了
                 Me.Close()
 
-            Case 3
+            Case C_F_中止
                 'データ初期化
                 DispMessage(String.Empty)
                 subInit_ControlValue() 'コントロール初期化
-            Case 5
+            Case C_F_表示
                 ' PrintType is set before the checks so gSearchInfo holds the mode along with the
                 ' criteria.
                 gSearchInfo.PrintType = PrintType.Preview
@@ -513,19 +513,19 @@ Public Class frmH2482KC
                     subExecutePreview(dt)
                 End If
 
-            Case 6
+            Case C_F_即印刷
                 gSearchInfo.PrintType = PrintType.Print
                 If fncIsExcute(dt) = True Then
                     subExecutePrint(dt)
                 End If
 
-            Case 7
+            Case C_F_PDF
                 gSearchInfo.PrintType = PrintType.PDF
                 If fncIsExcute(dt) = True Then
                     subExecutePDF(dt)
                 End If
 
-            Case 8
+            Case C_F_CSV
                 gSearchInfo.PrintType = PrintType.CSV
                 If fncIsExcute(dt) = True Then
                     subExecuteCSV(dt)
