@@ -891,8 +891,6 @@ Public Class clsH2482KC_DB
         Dim sTrace As New System.Diagnostics.StackTrace
         strFunctionName = sTrace.GetFrame(1).GetMethod.Name
 
-        Dim count As Integer
-
         Try
 
             mcmdMate.Transaction = mtrnOracle
@@ -903,7 +901,7 @@ Public Class clsH2482KC_DB
                 .CommandText = strSQL
             End With
 
-            count = mcmdMate.ExecuteNonQuery
+            mcmdMate.ExecuteNonQuery()
 
             Return True
 

@@ -111,8 +111,7 @@ Public Class frmH2482KC
                                         TxtDaibunruiTo.DoubleClick,
                                         TxtBumonFrom.DoubleClick,
                                         TxtBumonTo.DoubleClick
-        Dim targetTextbox As TextBox = DirectCast(sender, TextBox)
-        subSearchMaster(targetTextbox)
+        subSearchMaster(DirectCast(sender, TextBox))
     End Sub
 
     Private Sub TextBox_KeyDown(sender As Object, e As KeyEventArgs) _
@@ -124,8 +123,7 @@ Public Class frmH2482KC
                                         TxtBumonTo.KeyDown
         Select Case e.KeyCode
             Case Keys.Home
-                Dim targetTextbox As TextBox = DirectCast(sender, TextBox)
-                subSearchMaster(targetTextbox)
+                subSearchMaster(DirectCast(sender, TextBox))
 
         End Select
     End Sub
@@ -141,10 +139,6 @@ Public Class frmH2482KC
         Dim targetTextbox As TextBox = DirectCast(sender, TextBox)
         Dim comboBox As ComboBox = SelectTextBoxToComboBox(targetTextbox)
         Dim label As Label = SelectTextBoxToLabel(targetTextbox)
-        Dim dataSource As DataTable = New DataTable
-        ' ComboBoxDataSourceSetting sets the combo box's DataTable on Shown, and only when the
-        ' master query returned a table; without one no code has a name.
-        If comboBox.DataSource IsNot Nothing Then dataSource = DirectCast(comboBox.DataSource, Data.DataTable).Copy
 
         If targetTextbox.Text = String.Empty Then
             ' An emptied field gets back the configured default, which subInit_ControlValue fills
@@ -152,11 +146,13 @@ Public Class frmH2482KC
             targetTextbox.Text = gudt項目Data(targetTextbox.Tag).strNewSet
             label.Text = String.Empty
         ElseIf comboBox.DataSource Is Nothing Then
+            ' ComboBoxDataSourceSetting sets the combo box's DataTable on Shown, and only when the
+            ' master query returned a table; without one no code has a name.
             label.Text = String.Empty
         Else
             ' The code goes into the filter unquoted, so CD is matched as a number. With no match
             ' the name label is cleared; with several matches the first row's name is shown.
-            Dim rows() As DataRow = dataSource.Select(String.Format("CD = {0}", targetTextbox.Text))
+            Dim rows() As DataRow = DirectCast(comboBox.DataSource, DataTable).Select(String.Format("CD = {0}", targetTextbox.Text))
             If rows.Length = 0 Then
                 label.Text = String.Empty
             Else
@@ -192,7 +188,7 @@ Public Class frmH2482KC
                 '選択項目データセット
                 TextBox.Text = fmMaster.mlngOutCD.ToString
                 With SelectTextBoxToLabel(TextBox)
-                    .Text = fmMaster.mstrOutNM.ToString
+                    .Text = fmMaster.mstrOutNM
                 End With
                 SelectNextControl(TextBox, True, True, True, True) 'カーソルを次コントロールに
             Else
@@ -265,7 +261,7 @@ Public Class frmH2482KC
         Dim row = DirectCast(targetComboBox.DataSource, Data.DataTable).Rows(targetComboBox.SelectedIndex)
 
         targetTextBox.Text = CInt(row("CD")).ToString
-        label.Text = CStr(row("NM")).ToString
+        label.Text = CStr(row("NM"))
 
         ' The last field keeps focus after a choice, matching the Down key, which also stops
         ' there.
@@ -320,9 +316,7 @@ Public Class frmH2482KC
     Private Sub TextBoxDate_DoubleClick(sender As Object, e As EventArgs) _
                         Handles TxtDate.DoubleClick
 
-        Dim boolCalender As Boolean
-        boolCalender = fncSearchCalendar(sender, Me)
-        If boolCalender = True Then
+        If fncSearchCalendar(sender, Me) Then
             SelectNextControl(ActiveControl, True, True, True, True)            'カーソルを次コントロールに
         End If
     End Sub
@@ -331,9 +325,7 @@ Public Class frmH2482KC
                             Handles TxtDate.KeyDown
         Select Case e.KeyCode
             Case Keys.Home
-                Dim boolCalender As Boolean
-                boolCalender = fncSearchCalendar(sender, Me)
-                If boolCalender = True Then
+                If fncSearchCalendar(sender, Me) Then
                     SelectNextControl(ActiveControl, True, True, True, True)            'カーソルを次コントロールに
                 End If
         End Select
@@ -370,7 +362,7 @@ Public Class frmH2482KC
             If IsDate(Format(Val(Replace(objText.Text, "/", "")), "0000/00/00")) = True Then
                 If Format(CInt(Replace(objText.Text, "/", "")), "0000/00/00") >= CDate("1900/01/01") _
                     AndAlso Format(CInt(Replace(objText.Text, "/", "")), "0000/00/00") <= CDate("9998/12/31") Then
-                    wFrmMCalendar.mclMCalender1.SelectionEnd = Format(Format(CInt(Replace(objText.Text, "/", "")), "0000/00/00"), "")
+                    wFrmMCalendar.mclMCalender1.SelectionEnd = Format(CInt(Replace(objText.Text, "/", "")), "0000/00/00")
                 Else
                     wFrmMCalendar.mclMCalender1.SelectionEnd = Format(gintSTART_Date, "0000/00/00")    '処理日付
                 End If
