@@ -38,7 +38,7 @@ Module ModH2482KC
     Public gstrIni端末名称 As String          '端末名称
     Public glngIni担当者 As Long             '担当者
 
-    Public gintInt複数起動 As Integer         '複数起動(1=ok,0=no)
+    Public gintIni複数起動 As Integer         '複数起動(1=ok,0=no)
     Public gstrIniオラクル As String          'オラクルキー
     Public gstrIniCSV_READ_PATH As String     'CSV_READパス(カレント)
     Public gstrIniCSV_READ_PATHLast As String 'CSV_READパス(過去)
