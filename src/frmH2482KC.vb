@@ -230,6 +230,9 @@ Public Class frmH2482KC
 
         ' This returns the combo box to the bare arrow right of the text box: X 316 + 183 = 499,
         ' width 20.
+        ' Its text is unscrolled first: under Mono, a text box that narrow never scrolls back,
+        ' and disposing it at the end hangs the program.
+        targetComboBox.Select(0, 0)
         targetComboBox.SetBounds(targetTextBox.Location.X + targetTextBox.Width,
                                     targetTextBox.Location.Y,
                                     mComboBoxMinWidth,

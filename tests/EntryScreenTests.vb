@@ -58,6 +58,12 @@ Public Class EntryScreenTests
                      Click(second)
                      Assert.Equal({"2", "大分類2"}, {frm.TxtDaibunruiFrom.Text, frm.LblDaibunruiNmFrom.Text})
                      Assert.Same(frm.TxtDaibunruiTo, frm.ActiveControl)
+                     ' The next list closed on the row it already shows: F1 still ends.
+                     Dim cboTo = frm.CboDaibunruiTo
+                     Click(Center(cboTo))
+                     Click(cboTo.PointToScreen(New Point(cboTo.Width \ 2, cboTo.Height + cboTo.ItemHeight \ 2)))
+                     Press(frm, Keys.F1)
+                     Assert.True(frm.IsDisposed)
                  End Sub)
     End Sub
 
